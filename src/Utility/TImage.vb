@@ -48,7 +48,7 @@ Public Class TImage
                 x = (old_image.Width * 1) - (size.Width / 2)
                 y = 8
             Case WatermarkPosition.RightBottom
-                x = old_image.Width - size.Width
+                x = (old_image.Width * 1) - (size.Width / 2)
                 y = old_image.Height - size.Height
             Case WatermarkPosition.Center
                 x = CType(old_image.Width / 2, Single)
