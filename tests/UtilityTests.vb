@@ -162,7 +162,6 @@ Public Class UtilityTests
         Dim name As String = "brvkill" & New Random().Next(1000, 9999)
         Dim copy As String = Path.Combine(NewFolder(), name)
         File.Copy("/bin/sleep", copy)
-        Process.Start("chmod", "+x """ & copy & """").WaitForExit()
         Dim p As Process = Process.Start(copy, "60")
         Try
             Assert.True(WaitFor(Function() Process.GetProcessById(p.Id).ProcessName = name))

@@ -17,8 +17,9 @@ Module LicenceServer
                 Do While reader.ReadLine() <> ""
                 Loop
                 Console.WriteLine(If(target.StartsWith("/"), target, New Uri(target).PathAndQuery))
+                Dim body As String = "refused" & vbLf
                 Dim response() As Byte = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Type: text/plain" & vbCrLf &
-                    "Content-Length: 8" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & "refused" & vbLf)
+                    "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf & body)
                 stream.Write(response, 0, response.Length)
             End Using
         Loop
