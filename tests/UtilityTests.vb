@@ -155,6 +155,11 @@ Public Class UtilityTests
                 Case TImage.WatermarkPosition.Center : Assert.True(Math.Abs(centreX - 200) < 20 AndAlso Math.Abs(centreY - 100) < 20, pos.ToString)
             End Select
         Next
+        'A bad colour or an unwritable path is reported, and no file is written
+        Dim unwritten As String = Path.Combine(folder, "bad.png")
+        Assert.ThrowsAny(Of Exception)(Sub() TImage.AddWatermarkText(original, unwritten, ImageFormat.Png, "HELLO", TImage.WatermarkPosition.Center, "nocolour", 255))
+        Assert.False(File.Exists(unwritten))
+        Assert.ThrowsAny(Of Exception)(Sub() TImage.AddWatermarkText(original, Path.Combine(folder, "none", "bad.png"), ImageFormat.Png, "HELLO", TImage.WatermarkPosition.Center, "#FF0000", 255))
     End Sub
 
     <Fact>

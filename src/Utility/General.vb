@@ -86,7 +86,7 @@ Public Class General
         Dim offset As Integer = source.Length - 1
         Randomize()
         For i As Integer = 1 To length Step 1
-            code &= Mid(source, CInt(Rnd() * offset + 1), 1)
+            code &= Mid(source, Int(Rnd() * (offset + 1)) + 1, 1)
         Next
         Return code
     End Function

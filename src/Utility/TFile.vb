@@ -11,7 +11,8 @@ Public Class TFile
         fi.szDisplayName = New [String](ControlChars.NullChar, 260)
         fi.szTypeName = New String(ControlChars.NullChar, 80)
         SHGetFileInfo(file, FILE_ATTRIBUTE_NORMAL, fi, Marshal.SizeOf(fi), SHGFI_USEFILEATTRIBUTES Or SHGFI_ICON Or SHGFI_SMALLICON)
-        GetSmallIcon = Icon.FromHandle(fi.hIcon)
+        GetSmallIcon = CType(Icon.FromHandle(fi.hIcon).Clone(), Icon)
+        DestroyIcon(fi.hIcon)
     End Function
 
     Public Shared Sub ExecFileFolder(ByVal ff As String, ByVal focus As AppWinStyle)
@@ -40,6 +41,7 @@ Public Class TFile
             shortcut.WorkingDirectory = startPath
             shortcut.Save()
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -90,6 +92,8 @@ Public Class TFile
         Public hIcon As IntPtr
         Public hProcess As IntPtr
     End Structure
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
     Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" Alias "SHGetFileInfo" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
 

@@ -16,6 +16,7 @@ Public Class TImage
         Else
             pb.SizeMode = PictureBoxSizeMode.CenterImage
         End If
+        img.Dispose()
     End Sub
     Public Shared Sub AddWatermarkText(ByVal oldFile As String, ByVal newFile As String, ByVal format As ImageFormat, ByVal text As String, ByVal pos As WatermarkPosition, ByVal col As String, ByVal alpha As Integer)
         '加载原始图片    
@@ -67,10 +68,13 @@ Public Class TImage
             '清理资源
             brush.Dispose()
             brush2.Dispose()
+            stringFormat.Dispose()
             '保存  
             new_bitmap.Save(newFile, format)
         Catch ex As Exception
+            Throw
         Finally
+            font.Dispose()
             old_image.Dispose()
             new_bitmap.Dispose()
             new_g.Dispose()

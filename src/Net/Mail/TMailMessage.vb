@@ -91,7 +91,7 @@ Public Class TMailMessage
             CheckEmailAddress = (InStr(1, emailAddress, "@", vbBinaryCompare) <= 0)
             If CheckEmailAddress = False Then Exit Function
             strTemp = Right(emailAddress, Len(emailAddress) - InStr(1, emailAddress, ".", vbBinaryCompare))
-            CheckEmailAddress = (Len(strTemp) > 0) And (InStr(1, emailAddress, ".", vbBinaryCompare) < Len(emailAddress))
+            CheckEmailAddress = (Len(strTemp) > 0) And (InStrRev(emailAddress, ".", -1, vbBinaryCompare) < Len(emailAddress))
             If CheckEmailAddress = False Then Exit Function
             emailAddress = Left(emailAddress, Len(emailAddress) - Len(strTemp) - 1)
             Do While InStr(1, emailAddress, ".", vbBinaryCompare) > 1
