@@ -55,13 +55,11 @@ Public Class TDateTime
         '我们的Styles (p_Styles): {月}|{第几个周}|{周几}!!{月}|{L}|{周几} / {月}|{第几个周}|{周几}/12|3|0 每月第3个周日，每年12月最后一个周日
         On Error Resume Next
         Dim intMonthCountOfWeekday As Integer
-        Dim intDayOfMonth As Integer
+        Dim intDaysInMonth As Integer
         Dim intWeekdayOrdinal As Integer
         Dim intWeekday As Integer = Weekday(dat, FirstDayOfWeek.Sunday)
-        intDayOfMonth = Date.DaysInMonth(Year(dat), Month(dat))
-        intWeekday = Weekday(dat, FirstDayOfWeek.Sunday)
-        intDayOfMonth = Date.DaysInMonth(Year(dat), Month(dat))
-        For i As Integer = 1 To intDayOfMonth
+        intDaysInMonth = Date.DaysInMonth(Year(dat), Month(dat))
+        For i As Integer = 1 To intDaysInMonth
             If intWeekday = Weekday(DateSerial(Year(dat), Month(dat), i), FirstDayOfWeek.Sunday) Then
                 intMonthCountOfWeekday += 1
                 '如果相等，就加1
