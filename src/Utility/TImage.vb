@@ -32,9 +32,8 @@ Public Class TImage
 
         '创建字体对象 （字体，大小）    
         Dim font As Font = New Font("Arial", 29)
-        Dim size As SizeF = New SizeF()
         '获取文字的宽度和高度
-        size = new_g.MeasureString(text, font)
+        Dim size As SizeF = new_g.MeasureString(text, font)
         '创建坐标变量
         Dim x As Single = 0
         Dim y As Single = 0
@@ -46,14 +45,14 @@ Public Class TImage
                 x = size.Width / 2
                 y = old_image.Height - size.Height
             Case WatermarkPosition.RightTop
-                x = (old_image.Width * 1) - (size.Width / 2)
+                x = old_image.Width - (size.Width / 2)
                 y = 8
             Case WatermarkPosition.RightBottom
-                x = (old_image.Width * 1) - (size.Width / 2)
+                x = old_image.Width - (size.Width / 2)
                 y = old_image.Height - size.Height
             Case WatermarkPosition.Center
-                x = CType(old_image.Width / 2, Single)
-                y = CType((old_image.Height / 2) - (size.Height / 2), Single)
+                x = old_image.Width / 2
+                y = (old_image.Height / 2) - (size.Height / 2)
         End Select
 
         '创建刷子    
