@@ -83,10 +83,9 @@ Public Class General
     Public Shared Function GetRndString(ByVal source As String, ByVal length As Integer) As String
         If length <= 0 Then Return ""
         Dim code As String = String.Empty
-        Dim offset As Integer = source.Length - 1
         Randomize()
-        For i As Integer = 1 To length Step 1
-            code &= Mid(source, Int(Rnd() * (offset + 1)) + 1, 1)
+        For i As Integer = 1 To length
+            code &= Mid(source, Int(Rnd() * source.Length) + 1, 1)
         Next
         Return code
     End Function

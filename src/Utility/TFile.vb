@@ -8,7 +8,7 @@ Public Class TFile
     Public Shared Function GetSmallIcon(ByVal file As String) As Icon
         On Error Resume Next
         Dim fi As New SHFILEINFO
-        fi.szDisplayName = New [String](ControlChars.NullChar, 260)
+        fi.szDisplayName = New String(ControlChars.NullChar, 260)
         fi.szTypeName = New String(ControlChars.NullChar, 80)
         SHGetFileInfo(file, FILE_ATTRIBUTE_NORMAL, fi, Marshal.SizeOf(fi), SHGFI_USEFILEATTRIBUTES Or SHGFI_ICON Or SHGFI_SMALLICON)
         GetSmallIcon = CType(Icon.FromHandle(fi.hIcon).Clone(), Icon)
