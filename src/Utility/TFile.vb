@@ -33,16 +33,12 @@ Public Class TFile
 
     Public Shared Sub CreateShortcut(ByVal shortcutName As String, ByVal target As String, ByVal startPath As String)
         'IWshRuntimeLibrary
-        Try
-            Dim shell As New IWshRuntimeLibrary.WshShellClass()
-            Dim shortcut As IWshRuntimeLibrary.IWshShortcut = CType(shell.CreateShortcut(shortcutName), IWshRuntimeLibrary.IWshShortcut)
+        Dim shell As New IWshRuntimeLibrary.WshShellClass()
+        Dim shortcut As IWshRuntimeLibrary.IWshShortcut = CType(shell.CreateShortcut(shortcutName), IWshRuntimeLibrary.IWshShortcut)
 
-            shortcut.TargetPath = target
-            shortcut.WorkingDirectory = startPath
-            shortcut.Save()
-        Catch ex As Exception
-            Throw
-        End Try
+        shortcut.TargetPath = target
+        shortcut.WorkingDirectory = startPath
+        shortcut.Save()
 
     End Sub
 

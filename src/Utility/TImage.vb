@@ -70,8 +70,6 @@ Public Class TImage
             stringFormat.Dispose()
             '保存  
             new_bitmap.Save(newFile, format)
-        Catch ex As Exception
-            Throw
         Finally
             font.Dispose()
             old_image.Dispose()
